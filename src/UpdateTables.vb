@@ -63,13 +63,16 @@ Public Class UpdateTables
     End Function
 
     ''' <summary>
-    ''' Unlike RunQuery, only an exception sets CheckError here, because NumberError is not read.
+    ''' As in RunQuery, a NumberError other than -1, or an exception, sets CheckError.
     ''' </summary>
     Public Sub DeletAllScript()
         CheckError = False
         Try
             Dim SqlDb As New SqlDbToolsConOpen(ConnectionString)
             SqlDb.ExecQuery(DropScriptWithoutTable, Nothing, True)
+            If (SqlDb.NumberError <> -1) Then
+                CheckError = True
+            End If
         Catch ex As Exception
             CheckError = True
         End Try
